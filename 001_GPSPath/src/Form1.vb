@@ -8,7 +8,7 @@ Imports System.Xml
 
 Public Class Form1
 
-    Dim executablePath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase) + "\"
+    Dim executablePath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) + System.IO.Path.DirectorySeparatorChar
     Dim gpxpatch As String
     Dim doc As New XmlDocument()
 
