@@ -8,7 +8,7 @@ Imports System.Reflection
 
 
 Module Module1
-	Public executablePath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\"
+	Public executablePath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & Path.DirectorySeparatorChar
 	Dim regkey As RegistryKey
 
 	Public Sub Main()

@@ -69,7 +69,7 @@ Module main
     Private Declare Function GetDesktopWindow Lib "coredll.dll" () As Int32
     Public Declare Function CeRunAppAtTime Lib "coredll" (ByVal AppName As String, ByRef ExecTime As SYSTEMTIME) As Boolean
     Private Dim executablePath As String = System.IO.Path.GetDirectoryName( _
-  System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase) & "\"
+  System.Reflection.Assembly.GetExecutingAssembly().Location) & Path.DirectorySeparatorChar
 
     Dim hWnd As Integer
     Public Dim SPI_SETDESKTOPWALLPAPER As Int32 = &HF2
@@ -196,6 +196,18 @@ Module main
         End Try
         Call ChangeWall()
     End Sub
+    Private Sub SetTime()
+        ' The next run is booked min minutes from now.
+        NewDate = Now.AddMinutes(min)
+        wakeuptime.wYear = NewDate.Year
+        wakeuptime.wMonth = NewDate.Month
+        wakeuptime.wDayOfWeek = NewDate.DayOfWeek
+        wakeuptime.wDay = NewDate.Day
+        wakeuptime.wHour = NewDate.Hour
+        wakeuptime.wMinute = NewDate.Minute
+        wakeuptime.wSecond = NewDate.Second
+        CeRunAppAtTime(Assembly.GetExecutingAssembly().Location, wakeuptime)
+    End Sub
     Private Sub GetGPS_CellID()
         ' Throwing here makes Main stop without touching any wallpaper.
         If SystemState.PhoneNoService Then Throw New Exception("Phone: NoService")
@@ -229,7 +241,7 @@ Module main
         ' resy holds a string and is compared numerically here, so of the listed resolutions only
         ' 480x800 takes the cropping path, and only for Google maps.
         If resy > 640 And mapx = "google" Then
-            Dim bm = New Bitmap(resx, resy)
+            Dim bm = New Bitmap(CInt(resx), CInt(resy))
             Dim gfx As Graphics
             gfx = Graphics.FromImage(bm)
             gfx.Clear(Color.Black)
@@ -247,7 +259,7 @@ Module main
         If land = True Or landco = True Or lands2u2 = True Then
             orig = New Bitmap(executablePath & "map1.gif")
             If resy > 640 And mapx = "google" Then
-                Dim bm = New Bitmap(resy, resx)
+                Dim bm = New Bitmap(CInt(resy), CInt(resx))
                 Dim gfx As Graphics
                 gfx = Graphics.FromImage(bm)
                 gfx.Clear(Color.Black)
