@@ -9,21 +9,31 @@ Public Class WallpaperMapTests
         MapStandIn.Requests.Clear()
         If Directory.Exists("/Windows") Then Directory.Delete("/Windows", True)
         Directory.CreateDirectory("/Windows")
+        File.Delete(Path.Combine(folder, "cash.png"))
     End Sub
 
-    ' Writes the settings, each "Name=Value", and runs the program with the radio seeing tower.
-    Private Function Run(ByVal tower As String, ByVal ParamArray settings() As String) As String
-        Dim key As String = Path.Combine(home, ".mono/registry/CurrentUser/software/zalrelinwallmaps")
+    ' Writes the settings, each "Name=Value", under HKCU\Software\key.
+    Private Sub Settings(ByVal key As String, ByVal ParamArray values() As String)
+        key = Path.Combine(home, ".mono/registry/CurrentUser/software", key)
         Directory.CreateDirectory(key)
-        File.WriteAllText(Path.Combine(key, "values.xml"), "<values>" & String.Concat(settings.Select(Function(setting) _
+        File.WriteAllText(Path.Combine(key, "values.xml"), "<values>" & String.Concat(values.Select(Function(setting) _
             "<value name=""" & setting.Split("="c)(0) & """ type=""string"">" & setting.Split("="c)(1) & "</value>")) & "</values>")
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(folder, "WMM Wallpaper Map.exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        start.EnvironmentVariables("HOME") = home
-        start.EnvironmentVariables("MONO_IOMAP") = "all"
-        If tower IsNot Nothing Then start.EnvironmentVariables("CELLTOWER") = tower
-        Using program As Process = Process.Start(start)
-            Return program.StandardOutput.ReadToEnd()
+    End Sub
+
+    ' Runs a program with the radio seeing tower, and returns what it and what it started print.
+    Private Function Start(ByVal program As String, ByVal tower As String) As String
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(folder, program) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        info.EnvironmentVariables("HOME") = home
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        If tower IsNot Nothing Then info.EnvironmentVariables("CELLTOWER") = tower
+        Using running As Process = Process.Start(info)
+            Return running.StandardOutput.ReadToEnd()
         End Using
+    End Function
+
+    Private Function Run(ByVal tower As String, ByVal ParamArray values() As String) As String
+        Settings("zalrelinwallmaps", values)
+        Return Start("WMM Wallpaper Map.exe", tower)
     End Function
 
     ' A value that the run left in its registry, or Nothing.
@@ -143,6 +153,23 @@ Public Class WallpaperMapTests
         Assert.Empty(MapStandIn.Requests)
         Assert.False(File.Exists(Path.Combine(folder, "cash.png")))
         Assert.Null(Value("Software\Microsoft\Today", "Wall"))
+    End Sub
+
+    <Fact>
+    Public Sub LauncherStartsTheProgramWhenAutoIsTrue()
+        Settings("wmmwallmaps", "Auto=True")
+        Assert.Contains("GetDesktopWindow", Start("WallpaperMap.exe", "262,1,1234,5678"))
+        Assert.Equal(New Size(240, 320), Cash("cash.png"))
+        Assert.StartsWith("Map hybrid", Value("Software\Microsoft\Today", "Wall"))
+    End Sub
+
+    <Theory>
+    <InlineData()>
+    <InlineData("Auto=False")>
+    Public Sub LauncherStartsNothingOtherwise(ByVal ParamArray values() As String)
+        Settings("wmmwallmaps", values)
+        Assert.Equal("", Start("WallpaperMap.exe", "262,1,1234,5678"))
+        Assert.False(File.Exists(Path.Combine(folder, "cash.png")))
     End Sub
 
 End Class
