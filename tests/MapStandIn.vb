@@ -21,7 +21,7 @@ Module MapStandIn
             Do While Requests.Count = 0
                 Threading.Thread.Sleep(100)
             Loop
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() server.Kill()
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() server.Kill()
             Environment.SetEnvironmentVariable("http_proxy", proxyAddress)
         End If
         Return proxyAddress

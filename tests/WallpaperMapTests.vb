@@ -1,6 +1,8 @@
 ' Runs the wallpaper map program as the README starts it, each test with its own registry (a
 ' scratch HOME), and reads what it wrote.
 Public Class WallpaperMapTests
+    Implements IDisposable
+
     Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly folder As String = AppDomain.CurrentDomain.BaseDirectory
 
@@ -10,6 +12,10 @@ Public Class WallpaperMapTests
         If Directory.Exists("/Windows") Then Directory.Delete("/Windows", True)
         Directory.CreateDirectory("/Windows")
         File.Delete(Path.Combine(folder, "cash.png"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Directory.Exists(home) Then Directory.Delete(home, True)
     End Sub
 
     ' Writes the settings, each "Name=Value", under HKCU\Software\key.
