@@ -9,9 +9,10 @@ Module MapStandIn
         If proxyAddress Is Nothing Then
             Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
             probe.Start()
-            proxyAddress = "http://127.0.0.1:" & CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+            Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
             probe.Stop()
-            Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapServer.exe") & """ " & proxyAddress.Split(":"c)(2)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            proxyAddress = "http://127.0.0.1:" & port
+            Dim server As Process = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MapServer.exe") & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             AddHandler server.OutputDataReceived, Sub(sender, e)
                                                       SyncLock Requests
                                                           If e.Data IsNot Nothing Then Requests.Add(Uri.UnescapeDataString(e.Data))

@@ -33,7 +33,9 @@ Public Class WallpaperMapTests
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         If tower IsNot Nothing Then info.EnvironmentVariables("CELLTOWER") = tower
         Using running As Process = Process.Start(info)
-            Return running.StandardOutput.ReadToEnd()
+            Dim output As String = running.StandardOutput.ReadToEnd()
+            running.WaitForExit()
+            Return output
         End Using
     End Function
 
@@ -147,7 +149,9 @@ Public Class WallpaperMapTests
     <Fact>
     Public Sub AutoBooksTheNextRun()
         Dim output As String = Run("262,1,1234,5678", "Auto=True", "Min=30")
-        Dim booked As Date = Date.Parse(output.Split({vbLf}, StringSplitOptions.None).Single(Function(line) line.StartsWith("CeRunAppAtTime")).Substring(15 + Path.Combine(folder, "WMM Wallpaper Map.exe").Length))
+        Dim booking As String = output.Split({vbLf}, StringSplitOptions.None).Single(Function(line) line.StartsWith("CeRunAppAtTime "))
+        Assert.StartsWith("CeRunAppAtTime " & Path.Combine(folder, "WMM Wallpaper Map.exe") & " ", booking)
+        Dim booked As Date = Date.Parse(booking.Substring(booking.Length - "yyyy-MM-dd HH:mm:ss".Length))
         Assert.InRange(booked, Now.AddMinutes(29), Now.AddMinutes(30))
     End Sub
 
