@@ -80,6 +80,20 @@ Public Class GPSPathTests
     End Sub
 
     <Fact>
+    Public Sub GetImageSavesOverAnExistingFile()
+        OpenGpx(Track(5))
+        answer = Path.Combine(Path.GetTempPath(), "existing.png")
+        File.WriteAllText(answer, "old")
+        ' The dialog's question whether to overwrite counts as answered yes.
+        form.SaveFileDialog1.OverwritePrompt = False
+        form.MenuItem1.PerformClick()
+        Using picture As New Bitmap(answer)
+            Assert.Equal(New Size(form.NumericUpDown1.Value, form.NumericUpDown2.Value), picture.Size)
+        End Using
+        Assert.True(form.MenuItem1.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub GetImageWithoutGpxSaysSoAndAsksNothing()
         form.MenuItem1.PerformClick()
         Assert.Equal({"GPX file not found"}, said)

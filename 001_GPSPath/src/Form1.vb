@@ -48,7 +48,7 @@ Public Class Form1
             remaining = remaining - bytesRead
         Loop
 
-        write_fs = New System.IO.FileStream(executablePath + FileName + ".png".ToString(), FileMode.OpenOrCreate, FileAccess.Write)
+        write_fs = New System.IO.FileStream(executablePath + FileName + ".png".ToString(), FileMode.Create, FileAccess.Write)
         ' Only the bytes actually read are written.
         write_fs.Write(buffer, 0, position)
         reader.Close()
@@ -84,7 +84,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        System.IO.File.Move(executablePath + "Map.png", SaveFileDialog1.FileName)
+        Microsoft.VisualBasic.FileIO.FileSystem.MoveFile(executablePath + "Map.png", SaveFileDialog1.FileName, True)
 
         MenuItem1.Enabled = True
         MenuItem1.Text = "Get image"
