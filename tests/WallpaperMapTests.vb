@@ -132,7 +132,7 @@ Public Class WallpaperMapTests
     <InlineData("True", "CHT.Wall.")>
     <InlineData("False", "Co0kie.Wall.")>
     Public Sub Co0kieWallpapersPointAtTheMap(ByVal version As String, ByVal prefix As String)
-        Run("262,1,1234,5678", "Co0kes=True", "Co0kesVer=" & version, "Land=True", "LandCo=True", "Lock=True")
+        Run("262,1,1234,5678", "Co0kes=True", "Co0kesVer=" & version, "LandCo=True", "Lock=True")
         Assert.Equal("", Value("Software\HTC\Manila", prefix & "HomeWidePortrait"))
         Assert.Equal(Path.Combine(folder, "cash.png"), Value("Software\HTC\Manila", prefix & "HomePortrait"))
         Assert.Equal(Path.Combine(folder, "cash1.png"), Value("Software\HTC\Manila", prefix & "HomeLandscape"))
@@ -141,7 +141,7 @@ Public Class WallpaperMapTests
 
     <Fact>
     Public Sub S2U2WallpapersPointAtTheMap()
-        Run("262,1,1234,5678", "s2u2=True", "Land=True", "Lands2u2=True")
+        Run("262,1,1234,5678", "s2u2=True", "Lands2u2=True")
         Assert.Equal(Path.Combine(folder, "cash.png"), Value("Software\A_C\S2U2", "Wallpaper"))
         Assert.Equal(Path.Combine(folder, "cash1.png"), Value("Software\A_C\S2U2", "WallpaperL"))
     End Sub

@@ -104,7 +104,7 @@ Module main
         Loop
         ' The saved name always ends in ".gif", whatever format the server returned.
         objfilestream = New FileStream(executablePath & FileName & ".gif".ToString _
-            , FileMode.OpenOrCreate, FileAccess.Write)
+            , FileMode.Create, FileAccess.Write)
         objfilestream.Write(sChars, 0, iBytesRead)
         objStream.Close()
         objfilestream.Close()
@@ -138,7 +138,7 @@ Module main
         If Loc <> "name" Then
             locs = Plat.ToString & "," & Plong.ToString
         Else
-            locs = Name
+            locs = Uri.EscapeDataString(Name)
         End If
         Try
             If mapx = "bing" Then
@@ -157,14 +157,14 @@ Module main
                             resy & "&pp=" & dots & ";34;&key=YOUR_BING_MAPS_KEY", "map")
                     ' The second image has width and height swapped, for landscape. It is saved as
                     ' map1.
-                    If land = True Then
+                    If land = True Or landco = True Or lands2u2 = True Then
                         DownImg("http://dev.virtualearth.net/REST/v1/Imagery/Map/" & map & "/" & locs & "?mapSize=" & resy & "," & _
                                 resx & "&pp=" & dots & ";34;&key=YOUR_BING_MAPS_KEY", "map1")
                     End If
                 Else
                     DownImg("http://dev.virtualearth.net/REST/v1/Imagery/Map/" & map & "/" & locs & "?mapSize=" & resx & "," & _
                             resy & "&key=YOUR_BING_MAPS_KEY", "map")
-                    If land = True Then
+                    If land = True Or landco = True Or lands2u2 = True Then
                         DownImg("http://dev.virtualearth.net/REST/v1/Imagery/Map/" & map & "/" & locs & "?mapSize=" & resy & "," & _
                                 resx & "&key=YOUR_BING_MAPS_KEY", "map1")
 
@@ -177,7 +177,7 @@ Module main
                     DownImg("http://maps.google.com/maps/api/staticmap?center=" & locs & "&zoom=" & Zoom.ToString & "&size=" & resx & "x" & _
                             resy & "&maptype=" & map & "&sensor=false" & "&markers=color:" & colorM & "|size:" & dotsize _
                             & "|" & locs, "map")
-                    If land = True Then
+                    If land = True Or landco = True Or lands2u2 = True Then
                         DownImg("http://maps.google.com/maps/api/staticmap?center=" & locs & "&zoom=" & Zoom.ToString & "&size=" & resy & "x" & _
                             resx & "&maptype=" & map & "&sensor=false" & "&markers=color:" & colorM & "|size:" & dotsize _
                             & "|" & locs, "map1")
@@ -185,7 +185,7 @@ Module main
                 Else
                     DownImg("http://maps.google.com/maps/api/staticmap?center=" & locs & "&zoom=" & Zoom.ToString & "&size=" & resx & "x" & _
                             resy & "&maptype=" & map & "&sensor=false", "map")
-                    If land = True Then
+                    If land = True Or landco = True Or lands2u2 = True Then
                         DownImg("http://maps.google.com/maps/api/staticmap?center=" & locs & "&zoom=" & Zoom.ToString & "&size=" & resy & "x" & _
                                 resx & "&maptype=" & map & "&sensor=false", "map1")
                     End If
@@ -254,6 +254,7 @@ Module main
         Else
             orig.Save(executablePath & "cash.png", ImageFormat.Png)
         End If
+        orig.Dispose()
         File.Delete(executablePath & "map.gif")
         ' cash1.png is the landscape image, used by the Today, Co0kie and S2U2 landscape settings.
         If land = True Or landco = True Or lands2u2 = True Then
@@ -271,6 +272,7 @@ Module main
             Else
                 orig.Save(executablePath & "cash1.png", ImageFormat.Png)
             End If
+            orig.Dispose()
             File.Delete(executablePath & "map1.gif")
         End If
         If today = True Then

@@ -12,7 +12,7 @@ Module MapServer
             Dim context As HttpListenerContext = listener.GetContext()
             Console.WriteLine(context.Request.RawUrl)
             Try
-                Dim png() As Byte = Draw(context.Request.Url)
+                Dim png() As Byte = Draw(New Uri(context.Request.Url, context.Request.RawUrl))
                 context.Response.ContentType = "image/png"
                 context.Response.ContentLength64 = png.Length
                 context.Response.OutputStream.Write(png, 0, png.Length)
