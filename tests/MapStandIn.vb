@@ -5,7 +5,7 @@ Module MapStandIn
     Public ReadOnly Requests As New List(Of String)
     Private proxyAddress As String
 
-    Public Function Proxy() As String
+    Public Sub Proxy()
         If proxyAddress Is Nothing Then
             Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
             probe.Start()
@@ -25,6 +25,5 @@ Module MapStandIn
             AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() server.Kill()
             Environment.SetEnvironmentVariable("http_proxy", proxyAddress)
         End If
-        Return proxyAddress
-    End Function
+    End Sub
 End Module
