@@ -48,7 +48,7 @@ Public Class Form1
             remaining = remaining - bytesRead
         Loop
 
-        write_fs = New System.IO.FileStream(executablePath + FileName + ".png".ToString(), FileMode.Create, FileAccess.Write)
+        write_fs = New System.IO.FileStream(executablePath + FileName + ".png", FileMode.Create, FileAccess.Write)
         ' Only the bytes actually read are written.
         write_fs.Write(buffer, 0, position)
         reader.Close()
@@ -77,8 +77,7 @@ Public Class Form1
 
         MsgBox("Download Complete")
 
-        ' 1 is DialogResult.OK.
-        If SaveFileDialog1.ShowDialog <> 1 Then
+        If SaveFileDialog1.ShowDialog <> DialogResult.OK Then
             MenuItem1.Enabled = True
             MenuItem1.Text = "Get image"
             Exit Sub
@@ -135,7 +134,7 @@ Public Class Form1
 
         On Error GoTo Err
 
-        If OpenFileDialog1.ShowDialog() <> 1 Then Exit Sub
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         Label1.Text = System.IO.Path.GetFileName(OpenFileDialog1.FileName)
         OpenFileDialog1.InitialDirectory = System.IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
