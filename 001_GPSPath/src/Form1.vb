@@ -9,7 +9,7 @@ Imports System.Xml
 Public Class Form1
 
     Dim executablePath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) + System.IO.Path.DirectorySeparatorChar
-    Dim gpxpatch As String
+    Dim gpxpath As String
     Dim doc As New XmlDocument()
 
     Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
@@ -68,12 +68,12 @@ Public Class Form1
         MenuItem1.Text = "Reading GPX"
         Application.DoEvents()
 
-        Call GetGPXPatch()
+        Call GetGPXPath()
 
         MenuItem1.Text = "Downloading"
         Application.DoEvents()
 
-        DownImg("http://maps.google.com/maps/api/staticmap?size=" & NumericUpDown1.Value.ToString & "x" & NumericUpDown2.Value.ToString & "&maptype=" & ComboBox1.SelectedItem.ToString & "&sensor=true&path=color:" & ComboBox2.SelectedItem.ToString & "|weight:" & NumericUpDown3.Value.ToString & gpxpatch, "Map")
+        DownImg("http://maps.google.com/maps/api/staticmap?size=" & NumericUpDown1.Value.ToString & "x" & NumericUpDown2.Value.ToString & "&maptype=" & ComboBox1.SelectedItem.ToString & "&sensor=true&path=color:" & ComboBox2.SelectedItem.ToString & "|weight:" & NumericUpDown3.Value.ToString & gpxpath, "Map")
 
         MsgBox("Download Complete")
 
@@ -91,9 +91,9 @@ Public Class Form1
     End Sub
 
 
-    Private Sub GetGPXPatch()
+    Private Sub GetGPXPath()
 
-        gpxpatch = Nothing
+        gpxpath = Nothing
         Dim skip As Double = 0
         Dim counter As Double = 0
 
@@ -117,7 +117,7 @@ Public Class Form1
         For Each childnode As XmlNode In doc.SelectNodes("/gpx/trk/trkseg/trkpt")
 
             ' Each kept point adds "|lat,lon" after the weight setting in the URL.
-            If counter = 0 Then gpxpatch = gpxpatch & "|" & childnode.Attributes("lat").Value & "," & childnode.Attributes("lon").Value
+            If counter = 0 Then gpxpath = gpxpath & "|" & childnode.Attributes("lat").Value & "," & childnode.Attributes("lon").Value
 
             counter = counter + 1
 
