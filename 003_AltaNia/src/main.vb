@@ -68,11 +68,11 @@ Module main
     End Structure
     Private Declare Function GetDesktopWindow Lib "coredll.dll" () As Int32
     Public Declare Function CeRunAppAtTime Lib "coredll" (ByVal AppName As String, ByRef ExecTime As SYSTEMTIME) As Boolean
-    Private Dim executablePath As String = System.IO.Path.GetDirectoryName( _
+    Private executablePath As String = System.IO.Path.GetDirectoryName( _
   System.Reflection.Assembly.GetExecutingAssembly().Location) & Path.DirectorySeparatorChar
 
     Dim hWnd As Integer
-    Public Dim SPI_SETDESKTOPWALLPAPER As Int32 = &HF2
+    Public SPI_SETDESKTOPWALLPAPER As Int32 = &HF2
     Private NewDate As Date
     Private wakeuptime As SYSTEMTIME
     Private Sub DownImg(ByVal url As String, ByVal FileName As String)
@@ -103,7 +103,7 @@ Module main
             iTotBytesRead -= iBytesJustRead
         Loop
         ' The saved name always ends in ".gif", whatever format the server returned.
-        objfilestream = New FileStream(executablePath & FileName & ".gif".ToString _
+        objfilestream = New FileStream(executablePath & FileName & ".gif" _
             , FileMode.Create, FileAccess.Write)
         objfilestream.Write(sChars, 0, iBytesRead)
         objStream.Close()
@@ -326,9 +326,9 @@ Module main
         ' x is random per run (0 to 999), so this value normally differs from the one stored by
         ' the previous run.
         Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Today\", "Wall", "Map " & map & x, Microsoft.Win32.RegistryValueKind.String)
-        ' &HFFFF broadcasts to all top-level windows. 242 equals SPI_SETDESKTOPWALLPAPER (&HF2).
+        ' &HFFFF broadcasts to all top-level windows.
         ' Message 15 is WM_PAINT, which asks for a redraw.
-        SendMessage(&HFFFF, WM_WININICHANGE, 242, 0)
+        SendMessage(&HFFFF, WM_WININICHANGE, SPI_SETDESKTOPWALLPAPER, 0)
         SendMessage(0, 15, 0, 0)
         hWnd = GetDesktopWindow()
         SendMessage(hWnd, WM_WININICHANGE, SPI_SETDESKTOPWALLPAPER, 0)
