@@ -18,7 +18,7 @@ Module main
     ''' <summary>
     ''' This is chosen once per process and appended to the registry wallpaper names.
     ''' </summary>
-    Dim x As String = rndn.Next(1000).ToString
+    Dim nameSuffix As String = rndn.Next(1000).ToString
     Dim sense As Boolean
     Dim today As Boolean
     Dim Co0kes As Boolean
@@ -78,34 +78,34 @@ Module main
     Private Sub DownImg(ByVal url As String, ByVal FileName As String)
         Dim objRequest As HttpWebRequest
         Dim objResponse As HttpWebResponse
-        Dim sChars() As Byte
+        Dim buffer() As Byte
         Dim objStream As Stream
         Dim objfilestream As FileStream
         Dim iBytesRead As Integer
-        Dim iTotBytesRead As Integer
-        Dim lenght As Integer
+        Dim iBytesLeft As Integer
+        Dim length As Integer
         objRequest = HttpWebRequest.Create(url)
         objResponse = objRequest.GetResponse
         objStream = objResponse.GetResponseStream()
-        lenght = objResponse.ContentLength
-        If lenght < 1 Then lenght = 1024 * 1024
-        ' ReDim takes an upper bound, so the buffer holds lenght + 1 bytes. With no usable
+        length = objResponse.ContentLength
+        If length < 1 Then length = 1024 * 1024
+        ' ReDim takes an upper bound, so the buffer holds length + 1 bytes. With no usable
         ' ContentLength, at most 1 MiB + 1 byte is read and saved.
-        ReDim sChars(lenght)
-        iTotBytesRead = sChars.Length
+        ReDim buffer(length)
+        iBytesLeft = buffer.Length
         ' The loop reads until the buffer is full or the stream ends. Only the bytes actually read
         ' are written to the file.
-        Do While iTotBytesRead > 0
+        Do While iBytesLeft > 0
             Dim iBytesJustRead As Integer = objStream.Read _
-                (sChars, iBytesRead, iTotBytesRead)
+                (buffer, iBytesRead, iBytesLeft)
             If iBytesJustRead = 0 Then Exit Do
             iBytesRead += iBytesJustRead
-            iTotBytesRead -= iBytesJustRead
+            iBytesLeft -= iBytesJustRead
         Loop
         ' The saved name always ends in ".gif", whatever format the server returned.
         objfilestream = New FileStream(executablePath & FileName & ".gif" _
             , FileMode.Create, FileAccess.Write)
-        objfilestream.Write(sChars, 0, iBytesRead)
+        objfilestream.Write(buffer, 0, iBytesRead)
         objStream.Close()
         objfilestream.Close()
     End Sub
@@ -323,9 +323,9 @@ Module main
         Catch ex As Exception
             MsgBox(ex.Message & " stwater files in Windows directory is read only!?", MsgBoxStyle.Critical, "Error")
         End Try
-        ' x is random per run (0 to 999), so this value normally differs from the one stored by
-        ' the previous run.
-        Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Today\", "Wall", "Map " & map & x, Microsoft.Win32.RegistryValueKind.String)
+        ' nameSuffix is random per run (0 to 999), so this value normally differs from the one
+        ' stored by the previous run.
+        Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Today\", "Wall", "Map " & map & nameSuffix, Microsoft.Win32.RegistryValueKind.String)
         ' &HFFFF broadcasts to all top-level windows.
         ' Message 15 is WM_PAINT, which asks for a redraw.
         SendMessage(&HFFFF, WM_WININICHANGE, SPI_SETDESKTOPWALLPAPER, 0)
@@ -338,8 +338,8 @@ Module main
         ' This replaces the home background file directly. The registry values are then pointed at
         ' the new "Map" name.
         File.Copy(executablePath & "cash.png", NewCopy, True)
-        Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\Manila\", "CachedBackgroundPath", "Map " & map & x, Microsoft.Win32.RegistryValueKind.String)
-        Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\Manila\", "HomeBackgroundPath", "Map " & map & x, Microsoft.Win32.RegistryValueKind.String)
+        Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\Manila\", "CachedBackgroundPath", "Map " & map & nameSuffix, Microsoft.Win32.RegistryValueKind.String)
+        Registry.SetValue("HKEY_CURRENT_USER\Software\HTC\Manila\", "HomeBackgroundPath", "Map " & map & nameSuffix, Microsoft.Win32.RegistryValueKind.String)
     End Sub
     Private Sub Co0kieChange()
         If Co0kesVer = True Then
