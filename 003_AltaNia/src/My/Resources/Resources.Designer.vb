@@ -3,9 +3,9 @@ Namespace My.Resources
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
     Friend Module Resources
 
-        Private _resMgr As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
 
-        Private _resCulture As Global.System.Globalization.CultureInfo
+        Private resourceCulture As Global.System.Globalization.CultureInfo
 
         '<summary>
         '  Returns the cached ResourceManager instance used by this class.
@@ -13,11 +13,11 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                If Object.ReferenceEquals(_resMgr, Nothing) Then
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("AltaNia.Resources", GetType(Resources).Assembly)
-                    _resMgr = temp
+                    resourceMan = temp
                 End If
-                Return _resMgr
+                Return resourceMan
             End Get
         End Property
 
@@ -28,10 +28,10 @@ Namespace My.Resources
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
-                Return _resCulture
+                Return resourceCulture
             End Get
             Set(ByVal value As Global.System.Globalization.CultureInfo)
-                _resCulture = value
+                resourceCulture = value
             End Set
         End Property
     End Module
