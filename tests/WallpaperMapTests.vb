@@ -27,16 +27,21 @@ Public Class WallpaperMapTests
     End Sub
 
     ' Runs a program with the radio seeing tower, and returns what it and what it started print.
+    ' Mono now and then dies on exit while it aborts its timer thread, before it saves the
+    ' registry; such a run is repeated.
     Private Function Start(ByVal program As String, ByVal tower As String) As String
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(folder, program) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(folder, program) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         info.EnvironmentVariables("HOME") = home
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         If tower IsNot Nothing Then info.EnvironmentVariables("CELLTOWER") = tower
         Using running As Process = Process.Start(info)
+            Dim errors As Task(Of String) = running.StandardError.ReadToEndAsync()
             Dim output As String = running.StandardOutput.ReadToEnd()
             running.WaitForExit()
-            Return output
+            If Not errors.Result.Contains("Thread was being aborted") Then Return output
         End Using
+        MapStandIn.Requests.Clear()
+        Return Start(program, tower)
     End Function
 
     Private Function Run(ByVal tower As String, ByVal ParamArray values() As String) As String
